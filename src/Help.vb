@@ -1,0 +1,7 @@
+Module Help
+
+    Sub LaunchHelp(ByVal Url As String, ByVal Topic As String)
+        Process.Start(Url & Topic)
+    End Sub
+
+End Module
