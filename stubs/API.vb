@@ -57,8 +57,8 @@ Namespace AuthorIT.API
             Return item
         End Function
 
-        Public Function Variables(ByVal name As String, ByVal partialMatch As Boolean) As IEnumerable(Of XElement)
-            Return Root.<Variables>.<Variable>.Where(Function(v) If(partialMatch, v.@name.Contains(name), v.@name = name))
+        Public Function Variables(ByVal name As String) As IEnumerable(Of XElement)
+            Return Root.<Variables>.<Variable>.Where(Function(v) v.@name = name)
         End Function
 
         Public Sub Save()
@@ -134,17 +134,20 @@ Namespace AuthorIT.API.Services
     Public Class Variable
         Inherits Service
 
-        Public Function SearchByName(ByVal name As String, ByVal partialMatch As Boolean) As IList(Of Dto.Variable)
-            Return Library.Variables(name, partialMatch).Select(AddressOf ToVariable).ToList()
+        ''' <summary>
+        ''' Every variable of exactly that name; the stand-in does not use the flag.
+        ''' </summary>
+        Public Function SearchByName(ByVal name As String, ByVal flag As Boolean) As IList(Of Dto.Variable)
+            Return Library.Variables(name).Select(AddressOf ToVariable).ToList()
         End Function
 
         Public Function GetByName(ByVal name As String) As Dto.Variable
-            Return ToVariable(Library.Variables(name, False).First())
+            Return ToVariable(Library.Variables(name).First())
         End Function
 
         Public Sub SetVariables(ByVal variables As IEnumerable(Of Dto.Variable))
             For Each item In variables
-                Library.Variables(item.Name, False).First().Value = item.Value
+                Library.Variables(item.Name).First().Value = item.Value
             Next
             Library.Save()
         End Sub

@@ -56,7 +56,7 @@ Public Class StylesTests
 
         Dim Doc = XElement.Parse(Output)
         Assert.Equal(restyled, String.Join("|", Doc...<cs>.Where(Function(c) c.@id = "2001").Select(Function(c) c.Value)))
-        Assert.Equal(Doc...<cs>.Count(), 2)
+        Assert.Equal(2, Doc...<cs>.Count())
     End Sub
 
     <Fact>
