@@ -127,4 +127,35 @@ Public Class DialogTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub HelpLinkOfBothDialogsStartsTheHelpPage()
+        Dim OldUrl = CommonSysVars.HELP_URL
+        Dim Folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()) & Path.DirectorySeparatorChar
+        Dim Marker = Folder & "ran"
+        Dim Script = Folder & "aitextrapi-replacestyles"
+        Directory.CreateDirectory(Folder)
+        File.WriteAllText(Script, "#!/bin/sh" & vbLf & "echo ran >> '" & Marker & "'" & vbLf)
+        Process.Start("chmod", "+x " & Script).WaitForExit()
+        CommonSysVars.HELP_URL = Folder
+        Dim OnLinkClicked = GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Try
+            Dim Runs = 0
+            For Each Dialog As Form In {SingleDialog(), BulkDialog("")}
+                Using Dialog
+                    Dim Link = Dialog.Controls.OfType(Of LinkLabel)().Single()
+                    OnLinkClicked.Invoke(Link, {New LinkLabelLinkClickedEventArgs(Link.Links(0))})
+                End Using
+                Runs += 1
+                Dim Until = Date.Now.AddSeconds(5)
+                Do While Date.Now < Until AndAlso Not (File.Exists(Marker) AndAlso File.ReadAllLines(Marker).Length >= Runs)
+                    Threading.Thread.Sleep(50)
+                Loop
+                Assert.Equal(Runs, If(File.Exists(Marker), File.ReadAllLines(Marker).Length, 0))
+            Next
+        Finally
+            CommonSysVars.HELP_URL = OldUrl
+            Directory.Delete(Folder, True)
+        End Try
+    End Sub
+
 End Class
