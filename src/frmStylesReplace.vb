@@ -70,7 +70,7 @@ Public Class frmStylesReplace
         ' list is empty.
         If cmbFindStyle.Text = "" Then
             MsgBox("Find style must be specified.", MsgBoxStyle.Exclamation, My.Application.Info.Title)
-        ElseIf rdoParagraph.Checked = True AndAlso cmbReplaceStyle.Text = "" Then
+        ElseIf chkRemoveStyle.Checked = False AndAlso cmbReplaceStyle.Text = "" Then
             MsgBox("Replace style must be specified.", MsgBoxStyle.Exclamation, My.Application.Info.Title)
         Else
             ValidateForm = True

@@ -249,8 +249,8 @@ Public Class frmStylesReplaceBulk
             ReplaceStyleName = ""
         End If
 
-        ' This rejects identical find and replace IDs, and any find ID already used by a rule of
-        ' either style type.
+        ' This rejects identical find and replace IDs, an empty replace style unless clearing, and
+        ' any find ID already used by a rule of either style type.
         If ValidActionAddition(FindStyleID, ReplaceStyleID) = True Then
 
             ' The log shows the combo values, not the -1 used when clearing.
@@ -287,6 +287,9 @@ Public Class frmStylesReplaceBulk
 
         If FindStyleID = ReplaceStyleID Then
             MsgBox("Find and Replace styles must be different.", MsgBoxStyle.Exclamation, sysvars.APP_NAME)
+            blnValid = False
+        ElseIf chkRemoveStyle.Checked = False AndAlso cmbReplaceStyle.Text = "" Then
+            MsgBox("Replace style must be specified.", MsgBoxStyle.Exclamation, sysvars.APP_NAME)
             blnValid = False
         Else
             Dim CheckFindStyle As Boolean = False

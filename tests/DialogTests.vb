@@ -61,15 +61,20 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub GoRefusesAnEmptyFindOrParagraphReplaceStyle()
+    Public Sub GoRefusesAnEmptyFindOrReplaceStyleUnlessClearing()
         Using Dialog = SingleDialog()
             Dialog.cmbFindStyle.SelectedIndex = -1
             Assert.EndsWith(": Find style must be specified.", Assert.Single(Answer("OK", Sub() Dialog.btnOK.PerformClick())))
             Dialog.rdoParagraph.Checked = True
             Dialog.cmbReplaceStyle.SelectedIndex = -1
             Assert.EndsWith(": Replace style must be specified.", Assert.Single(Answer("OK", Sub() Dialog.btnOK.PerformClick())))
+            Dialog.rdoCharacter.Checked = True
+            Dialog.cmbReplaceStyle.SelectedIndex = -1
+            Assert.EndsWith(": Replace style must be specified.", Assert.Single(Answer("OK", Sub() Dialog.btnOK.PerformClick())))
             Assert.Equal(DialogResult.None, Dialog.DialogResult)
             Assert.Equal("", aitextraspi_replace_styles.My.Settings.DefStyleType)
+            Dialog.chkRemoveStyle.Checked = True
+            Assert.Empty(Answer("OK", Sub() Dialog.btnOK.PerformClick()))
         End Using
     End Sub
 
@@ -112,9 +117,13 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub AddRuleRefusesEqualAndRepeatedStylesAndRemoveDropsTheRule()
+    Public Sub AddRuleRefusesEqualRepeatedOrMissingStylesAndRemoveDropsTheRule()
         Using Dialog = BulkDialog("")
             Assert.EndsWith(": There must be at least one style replcaement rule.", Assert.Single(Answer("OK", Sub() Dialog.btnOK.PerformClick())))
+            Dialog.rdoCharacter.Checked = True
+            Dialog.cmbFindStyle.SelectedValue = 2001
+            Dialog.cmbReplaceStyle.SelectedIndex = -1
+            Assert.EndsWith(": Replace style must be specified.", Assert.Single(Answer("OK", Sub() Dialog.btnAddAction.PerformClick())))
             Assert.EndsWith(": Find and Replace styles must be different.", Assert.Single(AddRule(Dialog, True, 1001, 1001)))
             Assert.Empty(AddRule(Dialog, True, 1001, 1002))
             Assert.Empty(AddRule(Dialog, True, 1002, 1003))
