@@ -124,9 +124,10 @@ Module Styles
                         ' rewrites every identical occurrence in the parent at once.
                         If StyleType = "CHAR" And ReplaceStyle = "" Then
                             Dim PrevNode As XmlNode = TextNode.ParentNode
-                            ' A node whose parent was already rewritten earlier in this pass is
-                            ' detached and has no parent.
-                            If Not PrevNode Is Nothing Then
+                            ' A node whose parent, or an element above it, was already rewritten
+                            ' earlier in this pass is detached from the document. It is left for
+                            ' the next pass, which finds it again.
+                            If Not PrevNode Is Nothing AndAlso Not TextNode.SelectSingleNode("ancestor::Text") Is Nothing Then
                                 'Remove a character style and restore the inner text.
                                 Dim strCharStyleText As String = TextNode.InnerXml
                                 WriteLogDebug(2, "Char Style Text: " & strCharStyleText)
