@@ -120,7 +120,7 @@ Public Class aitextrapi_replace_styles
             Dim _AuthenticationHelper As New AuthoritAuthentication
 
             Dim ObjectService = CTX.GetServiceInstance(Of AuthorIT.API.Services.ObjectCommon)()
-            Dim ParaStyleService = CTX.GetServiceInstance(Of AuthorIT.API.Services.Style)()
+            Dim StyleService = CTX.GetServiceInstance(Of AuthorIT.API.Services.Style)()
 
             General.ProgressForm = New frmProgress
 
@@ -165,7 +165,7 @@ Public Class aitextrapi_replace_styles
             Dim frmReplaceStyle = New frmStylesReplace With {.FormParaStyles = New Dictionary(Of Integer, String), _
                                                              .FormCharStyles = New Dictionary(Of Integer, String)}
 
-            Styles.GetStyles(ParaStyleService, ParaStyles, CharStyles, False)
+            Styles.GetStyles(StyleService, ParaStyles, CharStyles, False)
 
             ' The form receives the same dictionary instances, which replace the empty ones
             ' created above.
@@ -307,7 +307,7 @@ Public Class aitextrapi_replace_styles
             Dim _AuthenticationHelper As New AuthoritAuthentication
 
             Dim ObjectService = CTX.GetServiceInstance(Of AuthorIT.API.Services.ObjectCommon)()
-            Dim ParaStyleService = CTX.GetServiceInstance(Of AuthorIT.API.Services.Style)()
+            Dim StyleService = CTX.GetServiceInstance(Of AuthorIT.API.Services.Style)()
             Dim VariableService = CTX.GetServiceInstance(Of AuthorIT.API.Services.Variable)()
             Dim UserService = CTX.GetServiceInstance(Of AuthorIT.API.Services.UserAccount)()
 
@@ -352,7 +352,7 @@ Public Class aitextrapi_replace_styles
             Dim frmReplaceStyleBulk = New frmStylesReplaceBulk With {.FormParaStyles = New Dictionary(Of Integer, String),
                                                              .FormCharStyles = New Dictionary(Of Integer, String)}
 
-            Styles.GetStyles(ParaStyleService, ParaStyles, CharStyles, False)
+            Styles.GetStyles(StyleService, ParaStyles, CharStyles, False)
 
             ' The form receives the same dictionary instances, which replace the empty ones
             ' created above.
@@ -382,12 +382,12 @@ Public Class aitextrapi_replace_styles
                 Exit Sub
             End If
 
-            Dim _VariableService As AuthorIT.API.Dto.Variable
-            _VariableService = VariableService.GetByName(BulkStyleReplaceVarName)
+            Dim _BulkStyleReplaceVar As AuthorIT.API.Dto.Variable
+            _BulkStyleReplaceVar = VariableService.GetByName(BulkStyleReplaceVarName)
 
             ' Only the single Value string is loaded and saved, so a variant variable with
             ' per-variant values is refused.
-            If _VariableService.IsVariantCriteria = True Then
+            If _BulkStyleReplaceVar.IsVariantCriteria = True Then
                 Logs.WriteLogDebug(1, "ERROR: <BulkStyleReplaceSettings> is a variant variable, which cannot be used.")
                 MsgBox("ERROR: <BulkStyleReplaceSettings> is a variant variable, which cannot be used.", MsgBoxStyle.Exclamation, sysvars.APP_NAME)
                 General.ProgressForm.btnClose.Enabled = True
@@ -396,7 +396,7 @@ Public Class aitextrapi_replace_styles
 
             ' The stored value is the rule set as JSON text, and it is written back unchanged
             ' unless a supervisor saves new defaults.
-            frmReplaceStyleBulk.BulkFindReplaceData = _VariableService.Value
+            frmReplaceStyleBulk.BulkFindReplaceData = _BulkStyleReplaceVar.Value
 
             If frmReplaceStyleBulk.ShowDialog() = DialogResult.OK Then
 
@@ -417,10 +417,10 @@ Public Class aitextrapi_replace_styles
                         Logs.WriteLogDebug(1, "Saving find/replace rules to <BulkStyleReplaceSettings> variable.")
                         Logs.WriteLogDebug(2, "JSON: " & frmReplaceStyleBulk.BulkFindReplaceData)
 
-                        _VariableService.Value = frmReplaceStyleBulk.BulkFindReplaceData
+                        _BulkStyleReplaceVar.Value = frmReplaceStyleBulk.BulkFindReplaceData
 
                         Dim _variablesList As New Generic.List(Of AuthorIT.API.Dto.Variable)
-                        _variablesList.Add(_VariableService)
+                        _variablesList.Add(_BulkStyleReplaceVar)
 
                         ' SetVariables takes a list, so the single variable is wrapped in one.
                         VariableService.SetVariables(_variablesList)
@@ -465,13 +465,13 @@ Public Class aitextrapi_replace_styles
 
                     Dim TopicText As String
                     TopicText = TopicService.GetTopicTextXml(objBrief.ObjectId)
-                    Dim StyleName As String
+                    Dim ActionID As String
                     ' The total is reset for each topic, so the save decision covers only this
                     ' topic's actions.
                     Dim ReplaceCountTotal As Integer = 0
 
-                    For Each StyleName In frmReplaceStyleBulk.FormStyleActions.Keys
-                        Dim FindReplaceAction As StyleAction = frmReplaceStyleBulk.FormStyleActions.Item(StyleName)
+                    For Each ActionID In frmReplaceStyleBulk.FormStyleActions.Keys
+                        Dim FindReplaceAction As StyleAction = frmReplaceStyleBulk.FormStyleActions.Item(ActionID)
 
                         Logs.WriteLogDebug(2, "    Style Type: " & FindReplaceAction.StyleType)
                         Logs.WriteLogDebug(2, "    Finding Style: " & FindReplaceAction.FindStyleName & " (" & FindReplaceAction.FindStyleID & ")")
