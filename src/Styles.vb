@@ -208,7 +208,7 @@ Public Class StyleAction			'Class to store paragraph / character style informati
     Private pFindStyleName As String
     Private pFindStyleID As Integer
     Private pReplaceStyleName As String
-    Private pRepalceStyleID As Integer
+    Private pReplaceStyleID As Integer
     Private pClearCharStyle As Boolean
 
     ''' <summary>
@@ -264,10 +264,10 @@ Public Class StyleAction			'Class to store paragraph / character style informati
     ''' </summary>
     Public Property ReplaceStyleID() As Integer
         Get
-            Return pRepalceStyleID
+            Return pReplaceStyleID
         End Get
         Set(ByVal Value As Integer)
-            pRepalceStyleID = Value
+            pReplaceStyleID = Value
         End Set
     End Property
 

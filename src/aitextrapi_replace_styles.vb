@@ -9,7 +9,7 @@ Imports Newtonsoft.Json
 Public Class aitextrapi_replace_styles
     Implements IPlugin
 
-    Public _GLOBAL_AutenticationService As AuthorIT.API.Services.Authentication
+    Public _GLOBAL_AuthenticationService As AuthorIT.API.Services.Authentication
     Public ApplicationLicence As Licence
 
     ''' <summary>
@@ -102,7 +102,7 @@ Public Class aitextrapi_replace_styles
         Dim ConfigList As New AuthorIT.API.Configuration.LibraryConfigurationList(CommonAuthorITProcs.CreateLibraryConfig(LibAlias, e))
         Dim CTX As New AuthorIT.API.ApplicationContext(ConfigList)
 
-        _GLOBAL_AutenticationService = CTX.GetServiceInstance(Of AuthorIT.API.Services.Authentication)()
+        _GLOBAL_AuthenticationService = CTX.GetServiceInstance(Of AuthorIT.API.Services.Authentication)()
 
         Try
 
@@ -110,7 +110,7 @@ Public Class aitextrapi_replace_styles
             If My.Settings.DebugLevel <> "" Then Logs.DEBUG_LEVEL = My.Settings.DebugLevel
 
             Dim LoginResponse As AuthorIT.API.Dto.LoginResponse
-            LoginResponse = _GLOBAL_AutenticationService.Login(LibAlias, e.Username, e.Password)
+            LoginResponse = _GLOBAL_AuthenticationService.Login(LibAlias, e.Username, e.Password)
 
             If LoginResponse.Result <> AuthorIT.API.Dto.LoginResult.Success Then
                 MsgBox("Cannot connect: " & LoginResponse.ToString, MsgBoxStyle.Exclamation, "Plugin Error")
@@ -250,7 +250,7 @@ Public Class aitextrapi_replace_styles
 
                     ' This is called once per topic after any save, so the token is only checked
                     ' between topics and never during one topic's processing.
-                    _AuthenticationHelper.ReAuthenitcateIfNessary(_GLOBAL_AutenticationService)
+                    _AuthenticationHelper.ReAuthenticateIfNecessary(_GLOBAL_AuthenticationService)
 
                 Next
 
@@ -271,7 +271,7 @@ Public Class aitextrapi_replace_styles
         Finally
             ' This runs on every exit from the Try, including the early Exit Sub paths after a
             ' failed login, licence check or log file check.
-            _GLOBAL_AutenticationService.Logout()
+            _GLOBAL_AuthenticationService.Logout()
         End Try
 
     End Sub
@@ -289,7 +289,7 @@ Public Class aitextrapi_replace_styles
         Dim CTX As New AuthorIT.API.ApplicationContext(ConfigList)
 
         ' This is obtained before the Try so the Finally block can always call Logout on it.
-        _GLOBAL_AutenticationService = CTX.GetServiceInstance(Of AuthorIT.API.Services.Authentication)()
+        _GLOBAL_AuthenticationService = CTX.GetServiceInstance(Of AuthorIT.API.Services.Authentication)()
 
         Try
 
@@ -297,7 +297,7 @@ Public Class aitextrapi_replace_styles
             If My.Settings.DebugLevel <> "" Then Logs.DEBUG_LEVEL = My.Settings.DebugLevel
 
             Dim LoginResponse As AuthorIT.API.Dto.LoginResponse
-            LoginResponse = _GLOBAL_AutenticationService.Login(LibAlias, e.Username, e.Password)
+            LoginResponse = _GLOBAL_AuthenticationService.Login(LibAlias, e.Username, e.Password)
 
             If LoginResponse.Result <> AuthorIT.API.Dto.LoginResult.Success Then
                 MsgBox("Cannot connect: " & LoginResponse.ToString, MsgBoxStyle.Exclamation, "Plugin Error")
@@ -508,7 +508,7 @@ Public Class aitextrapi_replace_styles
                     i += 1
                     General.ProgressForm.Refresh()
 
-                    _AuthenticationHelper.ReAuthenitcateIfNessary(_GLOBAL_AutenticationService)
+                    _AuthenticationHelper.ReAuthenticateIfNecessary(_GLOBAL_AuthenticationService)
 
                 Next
 
@@ -529,7 +529,7 @@ Public Class aitextrapi_replace_styles
         Finally
             ' This runs on every exit from the Try, including each early Exit Sub in the bulk
             ' path.
-            _GLOBAL_AutenticationService.Logout()
+            _GLOBAL_AuthenticationService.Logout()
         End Try
 
     End Sub
@@ -564,7 +564,7 @@ Public Class AuthoritAuthentication
         _RunningTimer = System.DateTime.Now
     End Sub
 
-    Public Sub ReAuthenitcateIfNessary(ByRef authentication As AuthorIT.API.Services.Authentication)
+    Public Sub ReAuthenticateIfNecessary(ByRef authentication As AuthorIT.API.Services.Authentication)
         Dim AuthenticateSpan As TimeSpan = DateTime.Now - _RunningTimer
 
         ' Minutes is the whole-minutes part of the span, and the test is strictly greater than

@@ -20,7 +20,7 @@ Public Class PluginTests
         Dim Seen = Answer("OK", Sub() Proxy.ContextMenuEntries(0).OnClick.Invoke(Proxy, Click("writer", "wrong", 101)))
 
         Assert.StartsWith("Plugin Error: Cannot connect", Assert.Single(Seen))
-        Assert.Throws(Of InvalidOperationException)(Sub() Plugin._GLOBAL_AutenticationService.RefreshToken())
+        Assert.Throws(Of InvalidOperationException)(Sub() Plugin._GLOBAL_AuthenticationService.RefreshToken())
     End Sub
 
     <Fact>
@@ -33,7 +33,7 @@ Public Class PluginTests
         Assert.EndsWith("ERROR: Invalid Licence" & vbCrLf, Log)
         Assert.True(General.ProgressForm.btnClose.Enabled)
         Assert.Equal(General.ProgressForm.lstLog.Items.Count, Log.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Length)
-        Assert.Throws(Of InvalidOperationException)(Sub() Plugin._GLOBAL_AutenticationService.RefreshToken())
+        Assert.Throws(Of InvalidOperationException)(Sub() Plugin._GLOBAL_AuthenticationService.RefreshToken())
     End Sub
 
     <Fact>
