@@ -35,9 +35,8 @@ Friend Module ProcessFiles
 
     Sub SaveXMLFile(ByVal oDoc As XmlDocument, ByVal strOutputFile As String)
 
-        Dim outputXMLfile As String = strOutputFile
         Logs.WriteLog("Outputting XML file...")
-        oDoc.Save(outputXMLfile)
+        oDoc.Save(strOutputFile)
         Logs.WriteLog("Output complete.")
 
     End Sub

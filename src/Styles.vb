@@ -49,7 +49,6 @@ Module Styles
             Dim NodeList As XmlNodeList = doc.SelectNodes(strFindString, nsmgr)
             Dim total As Integer = NodeList.Count
             WriteLogDebug(3, "Processing " & total & " items with style...")
-            Dim currentitem As Integer = 1
 
             ReplaceCount = 0
             ' Passes repeat until the match count stops changing. Unwrapping rewrites the parent's
@@ -59,9 +58,8 @@ Module Styles
             Dim lastCount As Long = -1
             Do While total <> lastCount
                 lastCount = total
-                currentitem = 1
                 For Each TextNode As XmlNode In NodeList
-                    WriteLogDebug(12, "    TextNode.InnerText.ToString: " & TextNode.InnerText.ToString)
+                    WriteLogDebug(12, "    TextNode.InnerText.ToString: " & TextNode.InnerText)
 
                     ' Every branch below assigns MatchFound, so no value carries over from the
                     ' previous node.
@@ -75,13 +73,13 @@ Module Styles
 
                             If MatchCase Then
                                 ' Binary compares case-sensitively; Text ignores case.
-                                If StrComp(TextNode.InnerText.ToString, FindText, CompareMethod.Binary) = 0 Then
+                                If StrComp(TextNode.InnerText, FindText, CompareMethod.Binary) = 0 Then
                                     MatchFound = True
                                 Else
                                     MatchFound = False
                                 End If
                             Else
-                                If StrComp(TextNode.InnerText.ToString, FindText, CompareMethod.Text) = 0 Then
+                                If StrComp(TextNode.InnerText, FindText, CompareMethod.Text) = 0 Then
                                     MatchFound = True
                                 Else
                                     MatchFound = False
@@ -92,13 +90,13 @@ Module Styles
 
                             If MatchCase Then
                                 ' InStr returns a 1-based position, or 0 when FindText is absent.
-                                If InStr(TextNode.InnerText.ToString, FindText, CompareMethod.Binary) > 0 Then
+                                If InStr(TextNode.InnerText, FindText, CompareMethod.Binary) > 0 Then
                                     MatchFound = True
                                 Else
                                     MatchFound = False
                                 End If
                             Else
-                                If InStr(TextNode.InnerText.ToString, FindText, CompareMethod.Text) > 0 Then
+                                If InStr(TextNode.InnerText, FindText, CompareMethod.Text) > 0 Then
                                     MatchFound = True
                                 Else
                                     MatchFound = False
@@ -148,8 +146,6 @@ Module Styles
                             ReplaceCount = ReplaceCount + 1
                         End If
                     End If
-
-                    currentitem = currentitem + 1
                 Next
 
                 NodeList = doc.SelectNodes(strFindString, nsmgr)

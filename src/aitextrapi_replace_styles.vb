@@ -158,7 +158,7 @@ Public Class aitextrapi_replace_styles
 
             Logs.WriteLogDebug(1, "Starting Replace Styles...")
             Dim TopicService = CTX.GetServiceInstance(Of AuthorIT.API.Services.Topic)()
-            Dim topic = New AuthorIT.API.Dto.Topic()
+            Dim topic As AuthorIT.API.Dto.Topic
 
             Logs.WriteLogDebug(2, "Getting list of styles...")
             Dim i As Integer = 0
@@ -345,7 +345,7 @@ Public Class aitextrapi_replace_styles
 
             Logs.WriteLogDebug(1, "Starting Bulk Replace Styles...")
             Dim TopicService = CTX.GetServiceInstance(Of AuthorIT.API.Services.Topic)()
-            Dim topic = New AuthorIT.API.Dto.Topic()
+            Dim topic As AuthorIT.API.Dto.Topic
 
             Logs.WriteLogDebug(2, "Getting list of styles...")
             Dim i As Integer = 0

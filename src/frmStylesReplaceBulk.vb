@@ -63,8 +63,6 @@ Public Class frmStylesReplaceBulk
         cmbFindStyle.SelectedValue = My.Settings.DefFindStyle
         cmbReplaceStyle.SelectedValue = My.Settings.DefReplaceStyle
 
-        Dim DeserializedDataRoot As New Dictionary(Of String, Dictionary(Of String, StyleAction))
-
         'populate action listView
         If Me.BulkFindReplaceData.Trim <> "" Then
             ' Only the "Default" entry is read. A JSON text without it throws.
@@ -75,7 +73,7 @@ Public Class frmStylesReplaceBulk
                 ' Stored keys are discarded and the loaded rules are renumbered 1..n in stored
                 ' order. With 3 rules, ActionCount ends at 4.
                 Me.FormStyleActions.Add(Me.ActionCount, CurrentAction)
-                Dim Act As New ListViewItem
+                Dim Act As ListViewItem
                 Act = lstActions.Items.Add(Me.ActionCount.ToString(), CurrentAction.StyleType, 1)
                 Act.SubItems.Add(CurrentAction.FindStyleName)
                 Act.SubItems.Add(CurrentAction.ReplaceStyleName)
@@ -120,8 +118,7 @@ Public Class frmStylesReplaceBulk
             ' Wrapped under "Default" so that Load reads back the same shape.
             dataRoot.Add("Default", Me.FormStyleActions)
 
-            Dim SerialisedFormActions As String = JsonConvert.SerializeObject(dataRoot, Formatting.Indented)
-            Me.BulkFindReplaceData = SerialisedFormActions
+            Me.BulkFindReplaceData = JsonConvert.SerializeObject(dataRoot, Formatting.Indented)
 
             ''''''''''''''''''''''''''''''''''
 
@@ -221,7 +218,6 @@ Public Class frmStylesReplaceBulk
 
     Private Sub btnAddAction_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddAction.Click
 
-        Dim ListAction As New ListViewItem
         Dim FormAction As StyleAction
 
         Dim StyleType As String
@@ -293,9 +289,7 @@ Public Class frmStylesReplaceBulk
             blnValid = False
         Else
             Dim CheckFindStyle As Boolean = False
-            ' The keys are numeric strings, so converting each to Integer and back still finds its
-            ' entry.
-            For Each Key As Integer In Me.FormStyleActions.Keys
+            For Each Key As String In Me.FormStyleActions.Keys
                 If Me.FormStyleActions(Key).FindStyleID = FindStyleID Then
                     CheckFindStyle = True
                 End If
@@ -313,7 +307,7 @@ Public Class frmStylesReplaceBulk
     Private Sub btnRemoveAction_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemoveAction.Click
         ' MultiSelect is False, so at most one row is selected.
         If Me.lstActions.SelectedItems.Count > 0 Then
-            Dim KeyToRemove As String = (Me.lstActions.SelectedItems(0).Name)
+            Dim KeyToRemove As String = Me.lstActions.SelectedItems(0).Name
             Me.lstActions.Items.RemoveByKey(KeyToRemove)
             Me.FormStyleActions.Remove(KeyToRemove)
         End If
